@@ -460,7 +460,7 @@ Public Class clsEnergyPerAreaUnits
                         dVal *= 3.155
                     Case eEnergyPerAreaUnits.eWPM2
                         dVal *= 0.2931
-                    Case eEnergyPerAreaUnits.eTons
+                    Case eEnergyPerAreaUnits.eTonPFT2
                         ' A ton is taken as 12,000 BtuH, so 24,000 BtuH/ft² is 2 tons/ft².
                         dVal /= 12000.0
                 End Select
@@ -470,7 +470,7 @@ Public Class clsEnergyPerAreaUnits
                         dVal /= 0.2931
                     Case eEnergyPerAreaUnits.eWPFt2
                         dVal /= 0.092903
-                    Case eEnergyPerAreaUnits.eTons
+                    Case eEnergyPerAreaUnits.eTonPFT2
                         dVal /= 3517.2000000000003
                 End Select
             Case eEnergyPerAreaUnits.eWPFt2
@@ -479,10 +479,10 @@ Public Class clsEnergyPerAreaUnits
                         dVal /= 3.155
                     Case eEnergyPerAreaUnits.eWPM2
                         dVal *= 0.092903
-                    Case eEnergyPerAreaUnits.eTons
+                    Case eEnergyPerAreaUnits.eTonPFT2
                         dVal /= 37860.0
                 End Select
-            Case eEnergyPerAreaUnits.eTons
+            Case eEnergyPerAreaUnits.eTonPFT2
                 Select Case eOutUnits
                     Case eEnergyPerAreaUnits.eBTUHPFt2
                         dVal *= 12000.0
