@@ -219,7 +219,7 @@ Public Class clsPressureUnits
                     Case ePressureUnits.ekPa
                         dVal = dVal * 0.006894999999999999
                     Case ePressureUnits.ePa
-                        dVal = dVal * 0.006894999999999999
+                        dVal = dVal * 6.895
                 End Select
             Case ePressureUnits.ekPa
                 Select Case eOutUnits

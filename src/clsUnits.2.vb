@@ -289,7 +289,7 @@ Public Class clsEnergyUnits
                     Case eEnergyUnits.eHpHr
                         dVal *= 0.0003930132761164007
                     Case eEnergyUnits.eTherm
-                        dVal *= 100000.0
+                        dVal /= 100000.0
                 End Select
             Case eEnergyUnits.eWHr
                 Select Case eOutUnits
@@ -298,7 +298,7 @@ Public Class clsEnergyUnits
                     Case eEnergyUnits.eTherm
                         dVal /= 29307
                     Case eEnergyUnits.eHpHr
-                        dVal /= 0.0003930132761164007
+                        dVal /= 745.7
                 End Select
             Case eEnergyUnits.eHpHr
                 Select Case eOutUnits

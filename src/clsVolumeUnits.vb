@@ -186,7 +186,7 @@ Public Class clsVolumeUnits
                     Case eVolumeUnits.eMm3
                         dVal *= 231 / 25.4 ^ 3
                     Case eVolumeUnits.eCm3
-                        dVal *= 231 / 2.54 ^ 2
+                        dVal *= 231 / 2.54 ^ 3
                     Case eVolumeUnits.eM3
                         dVal *= 231 / 0.0254 ^ 3
                     Case eVolumeUnits.eL
