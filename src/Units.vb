@@ -204,39 +204,39 @@ Public Class clsPressureUnits
             Case ePressureUnits.eInWG
                 Select Case eOutUnits
                     Case ePressureUnits.ePSI
-                        dVal = dVal * 249000
-                        dVal = dVal / 6.895
-                    Case ePressureUnits.ekPa
                         dVal = dVal * 249
+                        dVal = dVal / 6895
+                    Case ePressureUnits.ekPa
+                        dVal = dVal * 0.249
                     Case ePressureUnits.ePa
-                        dVal = dVal * 249000
+                        dVal = dVal * 249
                 End Select
             Case ePressureUnits.ePSI
                 Select Case eOutUnits
                     Case ePressureUnits.eInWG
-                        dVal = dVal * 6.895
-                        dVal = dVal / 249000
+                        dVal = dVal * 6895
+                        dVal = dVal / 249
                     Case ePressureUnits.ekPa
-                        dVal = dVal * 0.006894999999999999
-                    Case ePressureUnits.ePa
                         dVal = dVal * 6.895
+                    Case ePressureUnits.ePa
+                        dVal = dVal * 6895
                 End Select
             Case ePressureUnits.ekPa
                 Select Case eOutUnits
                     Case ePressureUnits.eInWG
-                        dVal = dVal / 249
+                        dVal = dVal / 0.249
                     Case ePressureUnits.ePSI
                         dVal = dVal * 1000
-                        dVal = dVal / 6.895
+                        dVal = dVal / 6895
                     Case ePressureUnits.ePa
                         dVal = dVal * 1000
                 End Select
             Case ePressureUnits.ePa
                 Select Case eOutUnits
                     Case ePressureUnits.eInWG
-                        dVal = dVal / 249000
+                        dVal = dVal / 249
                     Case ePressureUnits.ePSI
-                        dVal = dVal / 6.895
+                        dVal = dVal / 6895
                     Case ePressureUnits.ekPa
                         dVal = dVal / 1000
                 End Select

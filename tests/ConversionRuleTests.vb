@@ -18,8 +18,10 @@ Public Class ConversionRuleTests
     <Fact()> Public Sub PressurePsiToPaUndoesItsReverse()
         Dim p As New clsPressureUnits(ePressureUnits.ePa, 0)
         p(ePressureUnits.ePSI) = 2
-        Assert.Equal(13.79, p.Value, 9)
+        Assert.Equal(13790, p.Value, 9)
         Assert.Equal(2, p(ePressureUnits.ePSI), 12)
+        ' The default inWG base: 1 inWG is 249 Pa.
+        UnitClassTests.AssertShown(New clsPressureUnits(ePressureUnits.eInWG, 1), "249.00", "Pa", ".04", "psi")
     End Sub
 
     <Fact()> Public Sub VolumeGallonToCubicCentimetresUndoesItsReverse()

@@ -85,7 +85,7 @@ Public Class DisplayAndEntryTests
         a.CopyTo(b)
         Assert.Equal(ePressureUnits.ekPa, b.Units)
         Assert.Equal(2000, b(ePressureUnits.ePa), 9)
-        UnitClassTests.AssertShown(b, "2.0", "kPa", ".008", "inWg")
+        UnitClassTests.AssertShown(b, "2.0", "kPa", "8.032", "inWg")
         Assert.True(b.Metric)
         Assert.Equal(1, b.LowRange)
         Assert.Equal(5, b.HighRange)

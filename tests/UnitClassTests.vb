@@ -16,8 +16,8 @@ Public Class UnitClassTests
     <Fact()> Public Sub PressureKeepsKPaAndShowsPaAndPsi()
         Dim p As New clsPressureUnits(ePressureUnits.ekPa, 2)
         Assert.Equal(2000, p(ePressureUnits.ePa), 9)
-        Assert.Equal(2 / 249, p(ePressureUnits.eInWG), 12)
-        AssertShown(p, "2000.00", "Pa", "290.07", "psi")
+        Assert.Equal(2 / 0.249, p(ePressureUnits.eInWG), 12)
+        AssertShown(p, "2000.00", "Pa", ".29", "psi")
     End Sub
 
     <Fact()> Public Sub TempRangeScalesFahrenheitToCelsius()
