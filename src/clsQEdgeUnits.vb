@@ -126,15 +126,15 @@ Public Class clsQEdgeUnits
             Case eQEdgeUnits.eWPerHrM
                 Select Case eOutUnits
                     Case eQEdgeUnits.eBtuPerHrFt
-                        ' Dividing by the same 0.0893 that the reverse multiplies by keeps the two
-                        ' directions exact inverses. Example: 8.93 W/m gives 100 BtuH/lf.
-                        dVal /= 0.0893
+                        ' Dividing by the same 0.9615 that the reverse multiplies by keeps the two
+                        ' directions exact inverses. Example: 96.15 W/m gives 100 BtuH/lf.
+                        dVal /= 0.9615
                 End Select
             Case eQEdgeUnits.eBtuPerHrFt
                 Select Case eOutUnits
                     Case eQEdgeUnits.eWPerHrM
-                        ' Example: 100 BtuH/lf becomes 8.93 W/m.
-                        dVal *= 0.0893
+                        ' Example: 100 BtuH/lf becomes 96.15 W/m.
+                        dVal *= 0.9615
                 End Select
         End Select
         Return dVal

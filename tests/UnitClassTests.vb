@@ -115,8 +115,8 @@ Public Class UnitClassTests
 
     <Fact()> Public Sub QEdgeConvertsToWattsPerMetre()
         Dim q As New clsQEdgeUnits(eQEdgeUnits.eBtuPerHrFt, 100)
-        Assert.Equal(8.93, q.Value(eQEdgeUnits.eWPerHrM), 9)
-        AssertShown(q, "8.93", "W/m", "100.00", "BtuH/lf")
+        Assert.Equal(96.15, q.Value(eQEdgeUnits.eWPerHrM), 9)
+        AssertShown(q, "96.15", "W/m", "100.00", "BtuH/lf")
     End Sub
 
     <Fact()> Public Sub RhoConvertsToKilogramsPerCubicMetre()
