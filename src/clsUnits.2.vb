@@ -456,28 +456,28 @@ Public Class clsEnergyPerAreaUnits
         Select Case eInUnits
             Case eEnergyPerAreaUnits.eBTUHPFt2
                 Select Case eOutUnits
-                    Case eEnergyPerAreaUnits.eWPFt2
-                        dVal *= 3.155
                     Case eEnergyPerAreaUnits.eWPM2
+                        dVal *= 3.155
+                    Case eEnergyPerAreaUnits.eWPFt2
                         dVal *= 0.2931
                     Case eEnergyPerAreaUnits.eTonPFT2
                         ' A ton is taken as 12,000 BtuH, so 24,000 BtuH/ft² is 2 tons/ft².
                         dVal /= 12000.0
                 End Select
-            Case eEnergyPerAreaUnits.eWPM2
+            Case eEnergyPerAreaUnits.eWPFt2
                 Select Case eOutUnits
                     Case eEnergyPerAreaUnits.eBTUHPFt2
                         dVal /= 0.2931
-                    Case eEnergyPerAreaUnits.eWPFt2
+                    Case eEnergyPerAreaUnits.eWPM2
                         dVal /= 0.092903
                     Case eEnergyPerAreaUnits.eTonPFT2
                         dVal /= 3517.2000000000003
                 End Select
-            Case eEnergyPerAreaUnits.eWPFt2
+            Case eEnergyPerAreaUnits.eWPM2
                 Select Case eOutUnits
                     Case eEnergyPerAreaUnits.eBTUHPFt2
                         dVal /= 3.155
-                    Case eEnergyPerAreaUnits.eWPM2
+                    Case eEnergyPerAreaUnits.eWPFt2
                         dVal *= 0.092903
                     Case eEnergyPerAreaUnits.eTonPFT2
                         dVal /= 37860.0
@@ -486,9 +486,9 @@ Public Class clsEnergyPerAreaUnits
                 Select Case eOutUnits
                     Case eEnergyPerAreaUnits.eBTUHPFt2
                         dVal *= 12000.0
-                    Case eEnergyPerAreaUnits.eWPFt2
-                        dVal *= 37860.0
                     Case eEnergyPerAreaUnits.eWPM2
+                        dVal *= 37860.0
+                    Case eEnergyPerAreaUnits.eWPFt2
                         dVal *= 3517.2000000000003
                 End Select
         End Select

@@ -82,12 +82,16 @@ Public Class ConversionRuleTests
     End Sub
 
     <Fact()> Public Sub EnergyPerAreaReachesTonsFromEveryUnit()
-        Assert.Equal(1, New clsEnergyPerAreaUnits(eEnergyPerAreaUnits.eWPM2, 3517.2).Value(eEnergyPerAreaUnits.eTonPFT2), 9)
-        Assert.Equal(1, New clsEnergyPerAreaUnits(eEnergyPerAreaUnits.eWPFt2, 37860).Value(eEnergyPerAreaUnits.eTonPFT2), 9)
+        Assert.Equal(1, New clsEnergyPerAreaUnits(eEnergyPerAreaUnits.eWPM2, 37860).Value(eEnergyPerAreaUnits.eTonPFT2), 9)
+        Assert.Equal(1, New clsEnergyPerAreaUnits(eEnergyPerAreaUnits.eWPFt2, 3517.2).Value(eEnergyPerAreaUnits.eTonPFT2), 9)
         Dim t As New clsEnergyPerAreaUnits(eEnergyPerAreaUnits.eTonPFT2, 1)
         Assert.Equal(12000, t(eEnergyPerAreaUnits.eBTUHPFt2), 9)
         t.EnglishOutUnits = eEnergyPerAreaUnits.eTonPFT2
-        UnitClassTests.AssertShown(t, "3517.20", "W/m²", "1.00", "")
+        UnitClassTests.AssertShown(t, "37860.00", "W/m²", "1.00", "")
+        ' 1 W/ft² is 10.76 W/m², and 1 BtuH/ft² is 0.2931 W/ft².
+        Assert.Equal(1 / 0.092903, New clsEnergyPerAreaUnits(eEnergyPerAreaUnits.eWPFt2, 1).Value(eEnergyPerAreaUnits.eWPM2), 9)
+        t.EnglishOutUnits = eEnergyPerAreaUnits.eWPFt2
+        UnitClassTests.AssertShown(t, "37860.00", "W/m²", "3517.20", "W/ft²")
     End Sub
 
     <Fact()> Public Sub CastUnitsConvertBackThroughTheSharedEnums()

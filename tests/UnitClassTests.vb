@@ -154,7 +154,7 @@ Public Class UnitClassTests
     <Fact()> Public Sub EnergyPerAreaConvertsToTonsAndWatts()
         Dim e As New clsEnergyPerAreaUnits(eEnergyPerAreaUnits.eBTUHPFt2, 24000)
         Assert.Equal(2, e(eEnergyPerAreaUnits.eTonPFT2), 9)
-        AssertShown(e, "7034.40", "W/m²", "24000.00", "BtuH/ft²")
+        AssertShown(e, "75720.00", "W/m²", "24000.00", "BtuH/ft²")
     End Sub
 
     <Fact()> Public Sub EnthalpyConvertsToKiloJoulesPerKilogram()
