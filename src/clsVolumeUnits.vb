@@ -133,8 +133,8 @@ Public Class clsVolumeUnits
 
     ''' <summary>
     ''' Each input unit has its own table of direct factors rather than passing through a common
-    ''' unit. A pair missing from a table returns dVal unchanged, including same-unit pairs and ft³
-    ''' to therm. Adding a unit therefore means adding a case to every table.
+    ''' unit. A pair missing from a table returns dVal unchanged, as same-unit pairs do. A therm is
+    ''' taken as 100,000 ft³. Adding a unit therefore means adding a case to every table.
     ''' </summary>
     Public Shared Function Convert(ByVal dVal As Double, _
       ByVal eInUnits As eVolumeUnits, ByVal eOutUnits As eVolumeUnits) As Double
@@ -156,7 +156,7 @@ Public Class clsVolumeUnits
                     Case eVolumeUnits.eM3
                         dVal *= 0.0254 ^ 3
                     Case eVolumeUnits.eL
-                        dVal *= 0.0254 ^ 3 * 0.001
+                        dVal *= 0.0254 ^ 3 * 1000
                 End Select
             Case eVolumeUnits.eFt3
                 Select Case eOutUnits
@@ -173,7 +173,9 @@ Public Class clsVolumeUnits
                     Case eVolumeUnits.eCm3
                         dVal *= 30.48 ^ 3
                     Case eVolumeUnits.eL
-                        dVal *= 0.3048 ^ 3 * 0.001
+                        dVal *= 0.3048 ^ 3 * 1000
+                    Case eVolumeUnits.eTherm
+                        dVal /= 100000
                 End Select
             Case eVolumeUnits.eGal
                 Select Case eOutUnits
@@ -184,13 +186,13 @@ Public Class clsVolumeUnits
                     Case eVolumeUnits.eTherm
                         dVal *= 231 / (12.0 ^ 3 * 100000)
                     Case eVolumeUnits.eMm3
-                        dVal *= 231 / 25.4 ^ 3
+                        dVal *= 231 * 25.4 ^ 3
                     Case eVolumeUnits.eCm3
-                        dVal *= 231 / 2.54 ^ 3
+                        dVal *= 231 * 2.54 ^ 3
                     Case eVolumeUnits.eM3
-                        dVal *= 231 / 0.0254 ^ 3
+                        dVal *= 231 * 0.0254 ^ 3
                     Case eVolumeUnits.eL
-                        dVal *= 231 / 0.0254 ^ 3 * 0.001
+                        dVal *= 231 * 0.0254 ^ 3 * 1000
                 End Select
             Case eVolumeUnits.eMm3
                 Select Case eOutUnits
@@ -201,7 +203,7 @@ Public Class clsVolumeUnits
                     Case eVolumeUnits.eTherm
                         dVal /= 304.8 ^ 3 * 100000
                     Case eVolumeUnits.eGal
-                        dVal *= 25.4 ^ 3 / 231
+                        dVal /= 25.4 ^ 3 * 231
                     Case eVolumeUnits.eCm3
                         dVal /= 10.0 ^ 3
                     Case eVolumeUnits.eM3
@@ -219,7 +221,7 @@ Public Class clsVolumeUnits
                     Case eVolumeUnits.eTherm
                         dVal /= 30.48 ^ 3 * 100000
                     Case eVolumeUnits.eGal
-                        dVal *= 2.54 ^ 3 / 231
+                        dVal /= 2.54 ^ 3 * 231
                     Case eVolumeUnits.eMm3
                         dVal *= 10.0 ^ 3
                     Case eVolumeUnits.eM3
@@ -237,28 +239,47 @@ Public Class clsVolumeUnits
                     Case eVolumeUnits.eTherm
                         dVal /= 0.3048 ^ 3 * 100000
                     Case eVolumeUnits.eGal
-                        dVal *= 0.0254 ^ 3 / 231
+                        dVal /= 0.0254 ^ 3 * 231
                     Case eVolumeUnits.eMm3
                         dVal *= 1000.0 ^ 3
                     Case eVolumeUnits.eCm3
                         dVal *= 100.0 ^ 3
                     Case eVolumeUnits.eL
-                        dVal *= 0.001
+                        dVal *= 1000
                 End Select
             Case eVolumeUnits.eL
                 Select Case eOutUnits
                     Case eVolumeUnits.eIn3
-                        dVal *= 0.001 * 0.0254 ^ 3
+                        dVal *= 0.001 / 0.0254 ^ 3
                     Case eVolumeUnits.eFt3
                         dVal *= 0.001 / 0.3048 ^ 3
                     Case eVolumeUnits.eTherm
                         dVal *= 0.001 / (0.3048 ^ 3 * 100000)
                     Case eVolumeUnits.eGal
-                        dVal *= 0.001 * 0.0254 ^ 3 / 231
+                        dVal *= 0.001 / (0.0254 ^ 3 * 231)
                     Case eVolumeUnits.eMm3
                         dVal *= 0.001 * 1000.0 ^ 3
                     Case eVolumeUnits.eCm3
                         dVal *= 0.001 * 100.0 ^ 3
+                    Case eVolumeUnits.eM3
+                        dVal *= 0.001
+                End Select
+            Case eVolumeUnits.eTherm
+                Select Case eOutUnits
+                    Case eVolumeUnits.eFt3
+                        dVal *= 100000
+                    Case eVolumeUnits.eIn3
+                        dVal *= 12.0 ^ 3 * 100000
+                    Case eVolumeUnits.eGal
+                        dVal *= 12.0 ^ 3 * 100000 / 231
+                    Case eVolumeUnits.eMm3
+                        dVal *= 304.8 ^ 3 * 100000
+                    Case eVolumeUnits.eCm3
+                        dVal *= 30.48 ^ 3 * 100000
+                    Case eVolumeUnits.eM3
+                        dVal *= 0.3048 ^ 3 * 100000
+                    Case eVolumeUnits.eL
+                        dVal *= 0.3048 ^ 3 * 100000 * 1000
                 End Select
         End Select
         Return dVal

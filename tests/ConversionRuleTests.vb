@@ -27,8 +27,22 @@ Public Class ConversionRuleTests
     <Fact()> Public Sub VolumeGallonToCubicCentimetresUndoesItsReverse()
         Dim v As New clsVolumeUnits(eVolumeUnits.eCm3, 0)
         v(eVolumeUnits.eGal) = 1
-        Assert.Equal(231 / 2.54 ^ 3, v.Value, 12)
+        Assert.Equal(3785.411784, v.Value, 9)
         Assert.Equal(1, v(eVolumeUnits.eGal), 12)
+    End Sub
+
+    <Fact()> Public Sub VolumeGallonsAndLitresCrossToEveryMetricUnit()
+        ' A gallon is 231 in³, which is 3.785411784 litres.
+        Assert.Equal(3.785411784, clsVolumeUnits.Convert(1, eVolumeUnits.eGal, eVolumeUnits.eL), 12)
+        Assert.Equal(0.003785411784, clsVolumeUnits.Convert(1, eVolumeUnits.eGal, eVolumeUnits.eM3), 15)
+        Assert.Equal(3785411.784, clsVolumeUnits.Convert(1, eVolumeUnits.eGal, eVolumeUnits.eMm3), 6)
+        Assert.Equal(1, clsVolumeUnits.Convert(3785411.784, eVolumeUnits.eMm3, eVolumeUnits.eGal), 12)
+        Assert.Equal(1 / 0.003785411784, clsVolumeUnits.Convert(1, eVolumeUnits.eM3, eVolumeUnits.eGal), 9)
+        Assert.Equal(1 / 3.785411784, clsVolumeUnits.Convert(1, eVolumeUnits.eL, eVolumeUnits.eGal), 12)
+        Assert.Equal(1000, clsVolumeUnits.Convert(1, eVolumeUnits.eM3, eVolumeUnits.eL), 9)
+        Assert.Equal(0.001, clsVolumeUnits.Convert(1, eVolumeUnits.eL, eVolumeUnits.eM3), 15)
+        Assert.Equal(0.016387064, clsVolumeUnits.Convert(1, eVolumeUnits.eIn3, eVolumeUnits.eL), 15)
+        Assert.Equal(1 / 0.016387064, clsVolumeUnits.Convert(1, eVolumeUnits.eL, eVolumeUnits.eIn3), 9)
     End Sub
 
     <Fact()> Public Sub AirChangesAreNeverConvertedAndKeepTheirOwnLabel()

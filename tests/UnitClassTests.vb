@@ -137,6 +137,12 @@ Public Class UnitClassTests
         Assert.Equal(172800, v(eVolumeUnits.eIn3), 6)
         Assert.Equal(172800 / 231, v(eVolumeUnits.eGal), 9)
         AssertShown(v, "2.83", "m³", "100.00", "ft³")
+        ' A therm is taken as 100,000 ft³, and a litre is a thousandth of a cubic metre.
+        v(eVolumeUnits.eTherm) = 0.5
+        Assert.Equal(50000, v.Value, 9)
+        v.MetricOutUnits = eVolumeUnits.eL
+        v.EnglishOutUnits = eVolumeUnits.eTherm
+        AssertShown(v, "1415842.33", "L", ".50", "therm")
     End Sub
 
     <Fact()> Public Sub VolumePerTimePerAreaConvertsToLitresPerSecondPerSquareMetre()
