@@ -133,8 +133,9 @@ Public Class clsVolumeUnits
 
     ''' <summary>
     ''' Each input unit has its own table of direct factors rather than passing through a common
-    ''' unit. A pair missing from a table returns dVal unchanged, as same-unit pairs do. A therm is
-    ''' taken as 100,000 ft³. Adding a unit therefore means adding a case to every table.
+    ''' unit, but a therm, taken as 100,000 ft³, goes through the ft³ table. A pair missing from a
+    ''' table returns dVal unchanged, as same-unit pairs do. Adding a unit therefore means adding a
+    ''' case to every table.
     ''' </summary>
     Public Shared Function Convert(ByVal dVal As Double, _
       ByVal eInUnits As eVolumeUnits, ByVal eOutUnits As eVolumeUnits) As Double
@@ -265,22 +266,7 @@ Public Class clsVolumeUnits
                         dVal *= 0.001
                 End Select
             Case eVolumeUnits.eTherm
-                Select Case eOutUnits
-                    Case eVolumeUnits.eFt3
-                        dVal *= 100000
-                    Case eVolumeUnits.eIn3
-                        dVal *= 12.0 ^ 3 * 100000
-                    Case eVolumeUnits.eGal
-                        dVal *= 12.0 ^ 3 * 100000 / 231
-                    Case eVolumeUnits.eMm3
-                        dVal *= 304.8 ^ 3 * 100000
-                    Case eVolumeUnits.eCm3
-                        dVal *= 30.48 ^ 3 * 100000
-                    Case eVolumeUnits.eM3
-                        dVal *= 0.3048 ^ 3 * 100000
-                    Case eVolumeUnits.eL
-                        dVal *= 0.3048 ^ 3 * 100000 * 1000
-                End Select
+                dVal = Convert(dVal * 100000, eVolumeUnits.eFt3, eOutUnits)
         End Select
         Return dVal
     End Function
