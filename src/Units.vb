@@ -250,8 +250,7 @@ Public Class clsPressureUnits
     ''' NullReferenceException at the latest on the field assignments.
     ''' </summary>
     Sub CopyTo(ByRef cUnit As clsPressureUnits)
-        Dim base As clsUnits = cUnit
-        MyBase.CopyTo(base)
+        MyBase.CopyTo(cUnit)
         cUnit.eBaseUnits = Me.eBaseUnits
         cUnit.eMetricOutUnits = Me.eMetricOutUnits
         cUnit.eEnglishOutUnits = Me.eEnglishOutUnits
@@ -447,8 +446,7 @@ Public Class clsTempRangeUnits
     End Function
 
     Sub CopyTo(ByRef cUnit As clsTempRangeUnits)
-        Dim base As clsUnits = cUnit
-        MyBase.CopyTo(base)
+        MyBase.CopyTo(cUnit)
         cUnit.eBaseUnits = Me.eBaseUnits
         cUnit.eMetricOutUnits = Me.eMetricOutUnits
         cUnit.eEnglishOutUnits = Me.eEnglishOutUnits
@@ -652,8 +650,7 @@ Public Class clsTempUnits
     End Function
 
     Sub CopyTo(ByRef cUnit As clsTempUnits)
-        Dim base As clsUnits = cUnit
-        MyBase.CopyTo(base)
+        MyBase.CopyTo(cUnit)
         cUnit.eBaseUnits = Me.eBaseUnits
         cUnit.eMetricOutUnits = Me.eMetricOutUnits
         cUnit.eEnglishOutUnits = Me.eEnglishOutUnits
@@ -840,8 +837,7 @@ Public Class clsForceUnits
     End Function
 
     Sub CopyTo(ByRef cUnit As clsForceUnits)
-        Dim base As clsUnits = cUnit
-        MyBase.CopyTo(base)
+        MyBase.CopyTo(cUnit)
         cUnit.eBaseUnits = Me.eBaseUnits
         cUnit.eMetricOutUnits = Me.eMetricOutUnits
         cUnit.eEnglishOutUnits = Me.eEnglishOutUnits
@@ -1038,8 +1034,7 @@ Public Class clsUnitMassUnits
 
 
     Sub CopyTo(ByRef cUnit As clsUnitMassUnits)
-        Dim base As clsUnits = cUnit
-        MyBase.CopyTo(base)
+        MyBase.CopyTo(cUnit)
         cUnit.eBaseUnits = Me.eBaseUnits
         cUnit.eMetricOutUnits = Me.eMetricOutUnits
         cUnit.eEnglishOutUnits = Me.eEnglishOutUnits
@@ -1222,8 +1217,7 @@ Public Class clsMassUnits
     End Function
 
     Sub CopyTo(ByRef cUnit As clsMassUnits)
-        Dim base As clsUnits = cUnit
-        MyBase.CopyTo(base)
+        MyBase.CopyTo(cUnit)
         cUnit.eBaseUnits = Me.eBaseUnits
         cUnit.eMetricOutUnits = Me.eMetricOutUnits
         cUnit.eEnglishOutUnits = Me.eEnglishOutUnits
@@ -1394,8 +1388,7 @@ Public Class clsDollarPerVolumeUnits
     ''' base-class state is copied first, and no value is converted.
     ''' </summary>
     Sub CopyTo(ByRef cUnit As clsVolumeUnits)
-        Dim base As clsUnits = cUnit
-        MyBase.CopyTo(base)
+        MyBase.CopyTo(cUnit)
         cUnit.Units = Me.eBaseUnits
         cUnit.MetricOutUnits = Me.eMetricOutUnits
         cUnit.EnglishOutUnits = Me.eEnglishOutUnits
