@@ -55,10 +55,10 @@ Public Class clsEfficiencyUnits
                 Return dValue
             End If
         End Get
-        Set(ByVal dBaseUnits As Double)
+        Set(ByVal Value As Double)
             ' The assigned number is taken to be in eConvUnits and is converted to the base
             ' units before it is stored.
-            dValue = Convert(dBaseUnits, eConvUnits, eBaseUnits)
+            dValue = Convert(Value, eConvUnits, eBaseUnits)
         End Set
     End Property
 
@@ -75,14 +75,14 @@ Public Class clsEfficiencyUnits
                 Return Convert(dValue, eBaseUnits, eEnglishOutUnits)
             End If
         End Get
-        Set(ByVal dBaseUnits As Double)
+        Set(ByVal Value As Double)
             ' The number is read in whichever display units DisplayUnitsMetric selects at this
             ' moment, so changing that flag between a read and a write changes the stored
             ' value.
             If DisplayUnitsMetric Then
-                dValue = Convert(dBaseUnits, eMetricOutUnits, eBaseUnits)
+                dValue = Convert(Value, eMetricOutUnits, eBaseUnits)
             Else
-                dValue = Convert(dBaseUnits, eEnglishOutUnits, eBaseUnits)
+                dValue = Convert(Value, eEnglishOutUnits, eBaseUnits)
             End If
         End Set
     End Property
@@ -102,8 +102,8 @@ Public Class clsEfficiencyUnits
         Get
             Return eMetricOutUnits
         End Get
-        Set(ByVal eUTemp As eEfficiencyUnits)
-            eMetricOutUnits = eUTemp
+        Set(ByVal Value As eEfficiencyUnits)
+            eMetricOutUnits = Value
         End Set
     End Property
 
@@ -112,8 +112,8 @@ Public Class clsEfficiencyUnits
         Get
             Return eEnglishOutUnits
         End Get
-        Set(ByVal eUTemp As eEfficiencyUnits)
-            eEnglishOutUnits = eUTemp
+        Set(ByVal Value As eEfficiencyUnits)
+            eEnglishOutUnits = Value
         End Set
     End Property
 
