@@ -351,7 +351,7 @@ Public Class clsEnergyPerAreaUnits
     Public Sub New(ByVal Units As eEnergyPerAreaUnits, ByVal dVal As Double)
         Init(Units, dVal)
     End Sub
-    '*************************************************************************'=*************************************************************************
+    '//////////////////////////////////////////////////////////////////////////
     Sub Init(ByVal Units As eEnergyPerAreaUnits, ByVal dVal As Double)
         Value = dVal
         eBaseUnits = Units
@@ -567,7 +567,7 @@ Public Class clsEnthalpyUnits
             If DisplayUnitsMetric Then
                 dValue = Convert(Val, CType(eMetricOutUnits, eEnergyUnits), CType(eBaseUnits, eEnergyUnits))
             Else
-                    dValue = Convert(Val, CType(eEnglishOutUnits, eEnergyUnits), CType(eBaseUnits, eEnergyUnits))
+                dValue = Convert(Val, CType(eEnglishOutUnits, eEnergyUnits), CType(eBaseUnits, eEnergyUnits))
             End If
         End Set
     End Property
@@ -719,7 +719,7 @@ Public Class clsRUnits
         End Get
         Set(ByVal Val As Double)
             If DisplayUnitsMetric Then
-                    dValue = Convert(Val, eMetricOutUnits, eBaseUnits)
+                dValue = Convert(Val, eMetricOutUnits, eBaseUnits)
             Else
                 dValue = Convert(Val, eEnglishOutUnits, eBaseUnits)
             End If
@@ -831,7 +831,7 @@ Public Class clsUUnits
         End Get
         Set(ByVal Val As Double)
             If DisplayUnitsMetric Then
-                    dValue = Convert(Val, eMetricOutUnits, eBaseUnits)
+                dValue = Convert(Val, eMetricOutUnits, eBaseUnits)
             Else
                 dValue = Convert(Val, eEnglishOutUnits, eBaseUnits)
             End If
