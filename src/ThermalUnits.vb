@@ -421,8 +421,7 @@ Public Class clsEnergyPerAreaUnits
     Overrides Function OutString(ByVal bDisplayMetric As Boolean, ByRef strUnits As String) As String
         Dim strVal As String
         If bDisplayMetric Then
-            ' Format$ returns the same String as Format does here.
-            strVal = Format$(Value(eMetricOutUnits), strMetricOutFormat)
+            strVal = Format(Value(eMetricOutUnits), strMetricOutFormat)
         Else
             strVal = Format(Value(eEnglishOutUnits), strEnglishOutFormat)
         End If
